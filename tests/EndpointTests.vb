@@ -1,4 +1,4 @@
-' Job 3: choose the endpoint, with the default-credentials rule of Robot. App.config sets a localhost endpoint.
+' Choose the endpoint, with the default-credentials rule of Robot. App.config sets a localhost endpoint.
 Public Class EndpointTests
 
     <Fact>

@@ -1,4 +1,4 @@
-' Job 2: send an error report without waiting, and cancel it.
+' Send an error report without waiting, and cancel it.
 Public Class SendErrorAsyncTests
 
     Private Shared Function Completed(oRobot As Robot, sToEmail As String, oState As Object, Optional bCancel As Boolean = False) As SendErrorCompletedEventArgs

@@ -1,4 +1,4 @@
-' Job 1: send an error report and wait for the reply. Needs the Robot stand-in on the endpoint in App.config.
+' Send an error report and wait for the reply. Needs the Robot stand-in on the endpoint in App.config.
 Public Class SendErrorTests
 
     <Fact>
